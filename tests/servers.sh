@@ -1,0 +1,33 @@
+#!/usr/bin/env bash
+# Starts and stops the Debian servers that the tests use, all on loopback.
+#   bash tests/servers.sh start [NAME...]   start the named servers (all when none is named)
+#   bash tests/servers.sh stop [NAME...]    stop them
+#   bash tests/servers.sh hosts NAME...     map demo host names to 127.0.0.1 in /etc/hosts
+#   bash tests/servers.sh packages          list the Debian packages that the servers need
+# Each server is one file tests/servers.d/NAME.sh; it defines start and stop functions and
+# names its packages in a line "# packages: ...".
+set -eu
+here="$(cd "$(dirname "$0")" && pwd)"
+export ROOT="$(dirname "$here")" STATE=/tmp/axnetwork-servers
+mkdir -p "$STATE"
+
+map_hosts() {
+  for name in "$@"; do
+    grep -qE "^127\.0\.0\.1[[:space:]](.*[[:space:]])?$name([[:space:]]|$)" /etc/hosts || echo "127.0.0.1 $name" >> /etc/hosts
+  done
+}
+
+names() {
+  if [ $# -gt 0 ]; then echo "$@"; else for f in "$here"/servers.d/*.sh; do basename "$f" .sh; done; fi
+}
+
+cmd="${1:-}"; shift || true
+case "$cmd" in
+  start|stop)
+    for name in $(names "$@"); do
+      ( source "$here/servers.d/$name.sh"; "$cmd" ) || { echo "servers.sh: $cmd $name failed" >&2; exit 1; }
+    done ;;
+  hosts) map_hosts "$@" ;;
+  packages) sed -n 's/^# packages: //p' "$here"/servers.d/*.sh | tr ' ' '\n' | sort -u | tr '\n' ' ' ;;
+  *) sed -n '2,9p' "$0"; exit 2 ;;
+esac
