@@ -47,12 +47,15 @@ service pop3-login {
   }
 }
 CONF
-  dovecot -c "$dir/dovecot.conf"
+  dovecot -c "$dir/dovecot.conf" < /dev/null > /dev/null 2>> "$dir/dovecot.log"
   for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && return 0; sleep 0.2; done
   return 1
 }
 
 stop() {
-  [ -f "$dir/run/master.pid" ] && kill "$(cat "$dir/run/master.pid")" 2>/dev/null
+  local pid
+  pid=$(cat "$dir/run/master.pid" 2>/dev/null) || return 0
+  kill "$pid" 2>/dev/null
+  for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
   rm -f "$dir/run/master.pid"
 }

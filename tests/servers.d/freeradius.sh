@@ -53,12 +53,15 @@ server default {
   }
 }
 CONF
-  freeradius -d "$dir" -n radiusd || return 1
+  freeradius -d "$dir" -n radiusd < /dev/null >> "$dir/radius.log" 2>&1 || return 1
   for i in $(seq 50); do [ -s "$dir/radiusd.pid" ] && return 0; sleep 0.2; done
   return 1
 }
 
 stop() {
-  [ -f "$dir/radiusd.pid" ] && kill "$(cat "$dir/radiusd.pid")" 2>/dev/null
+  local pid
+  pid=$(cat "$dir/radiusd.pid" 2>/dev/null) || return 0
+  kill "$pid" 2>/dev/null
+  for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
   rm -f "$dir/radiusd.pid"
 }

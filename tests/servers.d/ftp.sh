@@ -14,6 +14,9 @@ start() {
 }
 
 stop() {
-  [ -f "$dir/pid" ] && kill "$(cat "$dir/pid")" 2>/dev/null
+  local pid
+  pid=$(cat "$dir/pid" 2>/dev/null) || return 0
+  kill "$pid" 2>/dev/null
+  for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
   rm -f "$dir/pid"
 }
