@@ -1,0 +1,17 @@
+<%@ Page Language="C#" MasterPageFile="~/Layout.master" AutoEventWireup="true" CodeBehind="xen.aspx.cs" Inherits="AxNetworkCSharp.XenMonitorPage" Title="Xen" %>
+<asp:Content ID="Content1" ContentPlaceHolderID="container" runat="server">
+<h2>Xen</h2>
+<form id="Form1" runat="server">
+<table>
+<tr><td colspan="2"><asp:Label ID="ctlInfo" runat="server" Text="Module information" /></td></tr>
+<tr><td><asp:Label ID="XENHost" runat="server" Text="Xen host" /></td><td><asp:TextBox ID="ctlHost" runat="server" Columns="40" /></td></tr>
+<tr><td><asp:Label ID="XENUsername" runat="server" Text="User" /></td><td><asp:TextBox ID="ctlUsername" runat="server" Columns="40" /></td></tr>
+<tr><td><asp:Label ID="XENPassword" runat="server" Text="Password" /></td><td><asp:TextBox ID="ctlPassword" runat="server" Columns="40" /></td></tr>
+<tr><td></td><td><asp:Button ID="ctlConnect" runat="server" Text="Connect" OnClick="ctlConnect_Click" /></td></tr>
+<tr><td></td><td><asp:RadioButton ID="rbHost" runat="server" GroupName="Monitor" AutoPostBack="true" Text="Host" OnCheckedChanged="rbHost_CheckedChanged" /> <asp:RadioButton ID="rbVM" runat="server" GroupName="Monitor" AutoPostBack="true" Text="Virtual machine" OnCheckedChanged="rbVM_CheckedChanged" /> <asp:DropDownList ID="ctlVirtualMachines" runat="server" /></td></tr>
+<tr><td><asp:Label ID="Label1" runat="server" Text="Counters" /></td><td><asp:DataGrid ID="dgCounters" runat="server" AutoGenerateColumns="true" /></td></tr>
+<tr><td></td><td><asp:Button ID="ctlRefreshCounters" runat="server" Text="Refresh counters" OnClick="ctlRefreshCounters_Click" /></td></tr>
+<tr><td><asp:Label ID="Resultlbl" runat="server" Text="Result" /></td><td><asp:TextBox ID="ctlResult" runat="server" TextMode="MultiLine" Rows="2" Columns="60" /></td></tr>
+</table>
+</form>
+</asp:Content>
