@@ -1,5 +1,4 @@
 using System.Net;
-using System.Text;
 using System.Text.RegularExpressions;
 
 namespace TestKit;
@@ -24,7 +23,7 @@ public class WebPage
     WebPage(Uri url)
     {
         this.url = url;
-        client = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer() })
+        client = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), UseProxy = false })
         {
             Timeout = TimeSpan.FromMinutes(5),
         };
@@ -72,7 +71,7 @@ public class WebPage
             var field = fields.FirstOrDefault(f => f.Is(id));
             if (field != null)
                 return field.Type is "checkbox" or "radio" ? (field.Checked ? "True" : "False")
-                    : field.Tag == "select" ? field.Options.FirstOrDefault(o => o.Selected)?.Text ?? ""
+                    : field.Tag == "select" ? field.SelectedOption?.Text ?? ""
                     : field.Value;
             var start = Regex.Matches(Html, @"<(span|label|a|table)\b([^>]*)>")
                 .FirstOrDefault(m => Field.HasId(Attributes(m.Groups[2].Value), id))
@@ -150,9 +149,8 @@ public class WebPage
             }
             else if (f.Tag == "select")
             {
-                var option = f.Options.FirstOrDefault(o => o.Selected) ?? f.Options.FirstOrDefault();
-                if (option != null)
-                    data.Add(new(f.Name, option.Value));
+                if (f.SelectedOption != null)
+                    data.Add(new(f.Name, f.SelectedOption.Value));
             }
             else
                 data.Add(new(f.Name, f.Value ?? ""));
@@ -221,6 +219,9 @@ public class WebPage
         public string Type = "", Value;
         public bool Checked;
         public List<Option> Options = new();
+
+        /// <summary>The selected item of a drop-down; the first when none is marked, as a browser shows it.</summary>
+        public Option SelectedOption => Options.FirstOrDefault(o => o.Selected) ?? Options.FirstOrDefault();
 
         public Field(string tag, Dictionary<string, string> a)
         {
