@@ -45,7 +45,6 @@ public class HypervisorTests
     [Fact]
     public void XenDemoPrintsHostAndMachineCounters()
     {
-        Servers.MapHosts("xenhost.example");
         var output = Programs.Run("013_XenDemo/src/bin/Debug/XenDemo.exe", "xenhost.example", "root", Password);
         AssertCounters(output, "for Xen host: xenhost.example");
         // Xen gives numbers: test01 is powered off (0) and halted (0).
@@ -62,5 +61,66 @@ public class HypervisorTests
         var output = Programs.Run("013_XenDemo/src/bin/Debug/XenDemo.exe", host, "root", password);
         Assert.Contains("Connect, result: " + result, output);
         Assert.DoesNotContain("Performance counter values", output);
+    }
+}
+
+/// <summary>The xen and vmware pages of the C# site against the stand-in hypervisor server.</summary>
+public class HypervisorPageTests
+{
+    public HypervisorPageTests() => Servers.Start("hypervisor");
+
+    /// <summary>The Value cell of a counter row of dgCounters.</summary>
+    static string Cell(WebPage page, string counter) =>
+        page["dgCounters"].Split('\n').Select(row => row.Split('\t')).First(cells => cells[0] == counter)[2];
+
+    static WebPage ConnectAndRefreshHost(string file, string host)
+    {
+        var page = WebPage.Open("001_AxNetworkCSharp", file);
+        Assert.Equal(host, page["ctlHost"]);
+        page.Set("ctlPassword", "Stand-in-2024");
+        page.Click("ctlConnect");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Equal("Disconnect", page["ctlConnect"]);
+        Assert.Contains(">mail01 - Windows Server 2019</option>", page.Html);
+        page.Click("ctlRefreshCounters");
+        Assert.Matches(@"^\d+ MB$", Cell(page, "Memory Available"));
+        Assert.Equal("Powered on", Cell(page, "Power State"));
+        Assert.Equal("The counter does not apply to the host", Cell(page, "Guest Tools"));
+        page.Set("rbVM", "True");
+        page.PostBack("rbVM");
+        return page;
+    }
+
+    static void Disconnect(WebPage page)
+    {
+        page.Click("ctlConnect");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Equal("Connect", page["ctlConnect"]);
+        Assert.DoesNotContain("web01 - ", page.Html);
+    }
+
+    [Fact]
+    public void XenPageShowsHostAndMachineCounters()
+    {
+        var page = ConnectAndRefreshHost("xen.aspx", "xenhost.example");
+        page.Set("ctlVirtualMachines", "mail01 - Windows Server 2019");
+        page.Click("ctlRefreshCounters");
+        Assert.Equal("5 %", Cell(page, "CPU Usage CPU#0 (%)"));
+        // mail01 has one virtual CPU.
+        Assert.Equal("No such context (CPU or disk number)", Cell(page, "CPU Usage CPU#1 (%)"));
+        Assert.Equal("Not running", Cell(page, "Guest Tools"));
+        Disconnect(page);
+    }
+
+    [Fact]
+    public void VMwarePageShowsHostAndMachineCounters()
+    {
+        var page = ConnectAndRefreshHost("vmware.aspx", "esx01");
+        page.Set("ctlVirtualMachines", "test01 - Ubuntu 22.04");
+        page.Click("ctlRefreshCounters");
+        Assert.Equal("Halted", Cell(page, "Machine State"));
+        Assert.Equal("30 %", Cell(page, "Disk Usage (%)"));
+        Assert.Equal("7140 MB", Cell(page, "Disk Available (MB)"));
+        Disconnect(page);
     }
 }
