@@ -1,6 +1,7 @@
 // Small working replacement of the outside AxNetwork network component, which cant be had:
 // written from its callers in this repository. It hands the SSH work on to SSH.NET.
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Net.Sockets;
 using Renci.SshNet;
@@ -48,8 +49,8 @@ namespace AxNetwork
             if (e is SshAuthenticationException) return ERR_AUTH;
             if (e is SshOperationTimeoutException || e is TimeoutException) return ERR_TIMEOUT;
             if (e is ScpException) return ERR_COPY;
-            if (e is Renci.SshNet.Common.SftpPathNotFoundException) return ERR_NOTFOUND;
-            if (e is Renci.SshNet.Common.SftpPermissionDeniedException) return ERR_DENIED;
+            if (e is SftpPathNotFoundException) return ERR_NOTFOUND;
+            if (e is SftpPermissionDeniedException) return ERR_DENIED;
             if (e is SocketException) return ERR_CONNECT;
             if (e is IOException || e is UnauthorizedAccessException) return ERR_LOCALFILE;
             return ERR_PROTOCOL;
@@ -57,7 +58,7 @@ namespace AxNetwork
 
         public static ConnectionInfo Connection(string host, int port, string user, string password, params PrivateKeyFile[] keys)
         {
-            var methods = new System.Collections.Generic.List<AuthenticationMethod>();
+            var methods = new List<AuthenticationMethod>();
             if (keys.Length > 0) methods.Add(new PrivateKeyAuthenticationMethod(user, keys));
             if (password != "" || methods.Count == 0) methods.Add(new PasswordAuthenticationMethod(user, password));
             return new ConnectionInfo(host, port, user, methods.ToArray());
