@@ -1,0 +1,21 @@
+Public Class TftpTests
+
+    <Fact>
+    Public Sub TftpPutProgramAsksAgainForAMissingFileThenUploadsIt()
+        Servers.Start("tftpd")
+        Servers.MapHosts("tftpserver.example")
+        ' Two full blocks: the upload ends with an empty DATA block.
+        Dim name = "tftp-put-" & Guid.NewGuid().ToString() & ".bin"
+        Dim local = Path.Combine(Path.GetTempPath(), name)
+        Dim content = Enumerable.Range(0, 1024).Select(Function(i) CByte(i Mod 251)).ToArray()
+        File.WriteAllBytes(local, content)
+        ' The program takes a Windows path; MONO_IOMAP maps its backslashes.
+        Dim output = Programs.Run("004_TftpPutProgram/src/bin/Debug/TftpPutProgram.exe",
+            "", local & ".missing", local.Replace("/", "\"), "")
+        Assert.Contains("File: " & local & ".missing does not exist.", output)
+        Assert.Contains("leave blank to use: /network-component/" & name, output)
+        Assert.Contains("Put, result: 0: (Success)", output)
+        Assert.Equal(content, File.ReadAllBytes("/tmp/axnetwork-servers/tftp/network-component/" & name))
+    End Sub
+
+End Class
