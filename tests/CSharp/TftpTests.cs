@@ -61,4 +61,21 @@ public class TftpTests
         Assert.Equal(new byte[] { 0, 4, 0, 1 }, packets[2]);
         Assert.Equal(new byte[] { 0, 4, 0, 2 }, packets[3]);
     }
+
+    [Fact]
+    public void TftpPageGetsAndPutsAFile()
+    {
+        Servers.Start("tftpd");
+        Servers.MapHosts("tftp.sample.example");
+        var page = WebPage.Open("001_AxNetworkCSharp", "tftp.aspx");
+        var local = Path.Combine(Path.GetTempPath(), "tftp-page-" + Guid.NewGuid() + ".txt");
+        page.Set("ctlLocalFile", local);
+        page.Click("ctlGET");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Equal(File.ReadAllBytes(Served + "readme.txt"), File.ReadAllBytes(local));
+        page.Set("ctlRemoteFile", "/network-component/" + Path.GetFileName(local));
+        page.Click("ctlPUT");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Equal(File.ReadAllBytes(local), File.ReadAllBytes(Served + Path.GetFileName(local)));
+    }
 }

@@ -21,6 +21,17 @@ Public Class NtpTests
     End Sub
 
     <Fact>
+    Public Sub TimePageShowsTheServersTimeAndOffset()
+        Servers.Start("chrony")
+        Servers.MapHosts("time.example")
+        Dim page = WebPage.Open("002_AxNetworkVb", "TimePage.aspx")
+        page.Click("ctlQuery")
+        Assert.Equal("0: Success", page("ctlResult"))
+        Assert.Contains(DateTime.UtcNow.ToString("yyyy/MM/dd "), page("ctlTimeInfo"))
+        Assert.Contains("Difference between Time Server and Local Computer: 0 seconds", page("ctlTimeInfo"))
+    End Sub
+
+    <Fact>
     Public Sub NtpProgramShowsTheErrorForANameThatDoesNotResolve()
         Dim output = Programs.Run(NtpProgram, "nothing-here.invalid")
         Assert.Contains("GetTime, result: 1401: (The time server's name does not resolve)", output)

@@ -18,4 +18,22 @@ Public Class TftpTests
         Assert.Equal(content, File.ReadAllBytes("/tmp/axnetwork-servers/tftp/network-component/" & name))
     End Sub
 
+    <Fact>
+    Public Sub TftpPageGetsAndPutsAFile()
+        Servers.Start("tftpd")
+        Servers.MapHosts("tftp-server.example")
+        Dim served = "/tmp/axnetwork-servers/tftp/network-component/"
+        Dim page = WebPage.Open("002_AxNetworkVb", "tftp.aspx")
+        Dim name = "tftp-vbpage-" & Guid.NewGuid().ToString() & ".txt"
+        Dim local = Path.Combine(Path.GetTempPath(), name)
+        page.Set("ctlLocalFile", local)
+        page.Click("ctlGET")
+        Assert.Equal("0: Success", page("ctlResult"))
+        Assert.Equal(File.ReadAllBytes(served & "readme.txt"), File.ReadAllBytes(local))
+        page.Set("ctlRemoteFile", "/network-component/" & name)
+        page.Click("ctlPUT")
+        Assert.Equal("0: Success", page("ctlResult"))
+        Assert.Equal(File.ReadAllBytes(local), File.ReadAllBytes(served & name))
+    End Sub
+
 End Class
