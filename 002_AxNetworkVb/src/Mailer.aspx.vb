@@ -26,7 +26,7 @@ Partial Public Class httppost
         objHttp.Clear()
 
         Dim strMailer As String
-        strMailer = "TXT_COMPANY_NAME=test&TXT_COMPANY_URL=test&TXT_COMPANY_EMAIL=test"
+        strMailer = ctlPost.Text
 
         lResult = objHttp.LastError
         If lResult = 0 Then
