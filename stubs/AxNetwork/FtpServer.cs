@@ -49,9 +49,7 @@ namespace AxNetwork
                 client.Config.UploadDataType = BinaryTransfer ? FtpDataType.Binary : FtpDataType.ASCII;
                 client.Connect();
                 // FluentFTP asks for features after the logon: show the logon's own reply.
-                FtpReply logon = client.LastReplies.FirstOrDefault(r => r.Command != null &&
-                    (r.Command.StartsWith("PASS") || r.Command.StartsWith("USER")));
-                LastResponse = Text(logon.Code != null ? logon : client.LastReply);
+                LastResponse = Text(Reply("PASS", "USER"));
                 Done("Connect", 0);
             }
             catch (FtpAuthenticationException)
@@ -73,7 +71,7 @@ namespace AxNetwork
             try
             {
                 client.SetWorkingDirectory(path);
-                LastResponse = Text(client.LastReply);
+                LastResponse = Text(Reply("CWD"));
                 Done("ChangeDir", 0);
             }
             catch (Exception e)
@@ -117,6 +115,13 @@ namespace AxNetwork
                 LastResponse = e.Message;
             }
             Close("Disconnect", 0);
+        }
+
+        /// <summary>The newest reply to one of these commands (FluentFTP may send others after it), else the last reply.</summary>
+        FtpReply Reply(params string[] commands)
+        {
+            FtpReply reply = client.LastReplies.FirstOrDefault(r => r.Command != null && commands.Any(r.Command.StartsWith));
+            return reply.Code != null ? reply : client.LastReply;
         }
 
         static string Text(FtpReply reply)

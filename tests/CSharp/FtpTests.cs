@@ -44,4 +44,19 @@ public class FtpTests
         Assert.DoesNotContain("Upload local file", output);
         Assert.Contains("Disconnect, result: 0: (Success)", output);
     }
+
+    [Fact]
+    public void FtpPageShowsTheLogonAndChangeDirRepliesInPassiveMode()
+    {
+        Servers.Start("ftp");
+        var page = WebPage.Open("001_AxNetworkCSharp", "ftp.aspx");
+        Assert.Equal("True", page["ctlPASV"]);
+        page.Set("ctlFtpServer", "127.0.0.1");
+        page.Set("ctlFtpAccount", "ftpuser");
+        page.Set("ctlFtpPassword", "ftppass");
+        page.Set("ctlDirectory", "/upload");
+        page.Click("ctlSubmit");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Matches("^230 Login successful\\.\r?\n250 \"/upload\" is the current directory\\.$", page["ctlResponse"]);
+    }
 }

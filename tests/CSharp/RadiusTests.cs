@@ -25,4 +25,16 @@ public class RadiusTests
         Assert.Contains("User: " + user, output);
         Assert.Contains("CheckAccess, result: " + result, output);
     }
+
+    [Fact]
+    public void RadiusPageAcceptsTheDemoUser()
+    {
+        Servers.Start("freeradius");
+        var page = WebPage.Open("001_AxNetworkCSharp", "radius.aspx");
+        page.Set("ctlHost", "127.0.0.1");
+        page.Set("ctlPassword", "<DEMO_PASSWORD>");
+        page.Set("ctlSecret", "<RADIUS_SECRET>");
+        page.Click("ctlCheckAccess");
+        Assert.Equal("0: Success", page["ctlResult"]);
+    }
 }
