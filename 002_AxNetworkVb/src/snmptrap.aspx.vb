@@ -49,7 +49,7 @@ Public Class snmptrap
         objSnmpTrapManager.Clear()
 
         'Which SNMP version do we use?
-        If (Request("CTL_PROTOCOL") = "SNMP v1") Then
+        If (ctlProtocol.SelectedItem.Text = "SNMP v1") Then
             objSnmpTrapManager.ProtocolVersion = objConstants.nwSNMP_VERSION_V1
         Else
             objSnmpTrapManager.ProtocolVersion = objConstants.nwSNMP_VERSION_V2C
