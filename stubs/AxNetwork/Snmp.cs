@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. SNMP v1 and v2c over UDP, with its own BER
 // encoding; names of MIB-II's system group are built in, more come from LoadMibFile.
 using System;
