@@ -54,7 +54,7 @@ namespace AxNetworkCSharp
             while (objTraceRoute.LastError == 0)
             {
                 ctlRoute.Text = ctlRoute.Text + String.Format("#{0}, IP: {1} [ {2} ], Time: {3}ms.\r\n",
-                            objTraceHop.Hop, objTraceHop.IP, objTraceHop.Hop, objTraceHop.ResponseTime);
+                            objTraceHop.Hop, objTraceHop.IP, objTraceHop.Host, objTraceHop.ResponseTime);
                 
                 objTraceHop = (AxNetwork.TraceHop)objTraceRoute.FindNextHop();
             }

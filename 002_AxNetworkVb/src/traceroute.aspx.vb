@@ -28,7 +28,7 @@ Public Partial Class traceroute
 
         ctlRoute.Text = ""
         While (objTraceRoute.LastError = 0)
-            ctlRoute.Text += String.Format("#{0}, IP: {1} [ {2} ], Time: {3}ms." & vbNewLine, objHop.Hop, objHop.IP, objHop.Hop, objHop.ResponseTime)
+            ctlRoute.Text += String.Format("#{0}, IP: {1} [ {2} ], Time: {3}ms." & vbNewLine, objHop.Hop, objHop.IP, objHop.Host, objHop.ResponseTime)
 
             objHop = objTraceRoute.FindNextHop()
         End While
