@@ -6,6 +6,7 @@ using System;
 using System.Diagnostics;
 using System.Net;
 using System.Net.Sockets;
+using System.Threading;
 
 namespace AxNetwork
 {
@@ -56,7 +57,7 @@ namespace AxNetwork
         {
             from = null;
             time = replyTtl = 0;
-            int id = Process.GetCurrentProcess().Id & 0xffff, seq = ++sequence & 0xffff;
+            int id = Process.GetCurrentProcess().Id & 0xffff, seq = Interlocked.Increment(ref sequence) & 0xffff;
             var request = new byte[40];
             request[0] = 8;
             request[4] = (byte)(id >> 8); request[5] = (byte)id; request[6] = (byte)(seq >> 8); request[7] = (byte)seq;
