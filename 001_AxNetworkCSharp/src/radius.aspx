@@ -1,4 +1,4 @@
-<%@ Page Language="C#" MasterPageFile="~/Layout.master" AutoEventWireup="true" CodeBehind="radius.aspx.cs" Inherits="AxNetworkCSharp.radius" Title="RADIUS" %>
+<%@ Page ValidateRequest="false" Language="C#" MasterPageFile="~/Layout.master" AutoEventWireup="true" CodeBehind="radius.aspx.cs" Inherits="AxNetworkCSharp.radius" Title="RADIUS" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="container" runat="server">
 <h2>RADIUS</h2>
 <form id="Form1" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/layout.Master" AutoEventWireup="false" CodeBehind="radius.aspx.vb" Inherits="AxNetworkVb.radius" Title="RADIUS" %>
+<%@ Page ValidateRequest="false" Language="VB" MasterPageFile="~/layout.Master" AutoEventWireup="false" CodeBehind="radius.aspx.vb" Inherits="AxNetworkVb.radius" Title="RADIUS" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="container" runat="server">
 <h2>RADIUS</h2>
 <form id="Form1" runat="server">

@@ -175,7 +175,7 @@ public class WebPage
     void Parse()
     {
         fields.Clear();
-        foreach (Match m in Regex.Matches(Html, @"<input\b([^>]*)>|<textarea\b([^>]*)>(.*?)</textarea>|<select\b([^>]*)>(.*?)</select>", RegexOptions.Singleline))
+        foreach (Match m in Regex.Matches(Html, @"<input\b((?:[^>""]|""[^""]*"")*)>|<textarea\b([^>]*)>(.*?)</textarea>|<select\b([^>]*)>(.*?)</select>", RegexOptions.Singleline))
         {
             if (m.Groups[1].Success)
             {
