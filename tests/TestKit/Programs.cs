@@ -5,15 +5,15 @@ namespace TestKit;
 /// <summary>Runs the project's console programs and scripts as a user does.</summary>
 public static class Programs
 {
-    /// <summary>The checkout's root folder (the one holding AxNetwork.sln).</summary>
+    /// <summary>The checkout's root folder (the one holding AxNetwork.slnx).</summary>
     public static string Root { get; } = FindRoot();
 
     static string FindRoot()
     {
         var dir = AppContext.BaseDirectory;
-        while (dir != null && !File.Exists(Path.Combine(dir, "AxNetwork.sln")))
+        while (dir != null && !File.Exists(Path.Combine(dir, "AxNetwork.slnx")))
             dir = Path.GetDirectoryName(dir);
-        return dir ?? throw new InvalidOperationException("AxNetwork.sln not found above " + AppContext.BaseDirectory);
+        return dir ?? throw new InvalidOperationException("AxNetwork.slnx not found above " + AppContext.BaseDirectory);
     }
 
     /// <summary>Runs a console program under Mono, types the given lines, and returns all it printed.</summary>
