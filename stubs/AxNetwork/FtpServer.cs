@@ -35,6 +35,12 @@ namespace AxNetwork
         public bool BinaryTransfer { get; set; } = true;
         public string LastResponse { get; private set; } = "";
 
+        public override void Clear()
+        {
+            base.Clear();
+            LastResponse = "";
+        }
+
         public void Connect(string host, string user, string password)
         {
             if (client != null)

@@ -58,6 +58,12 @@ namespace AxNetwork
         public string CountryCodeEx { get; private set; }
         public string CountryName { get; private set; }
 
+        public override void Clear()
+        {
+            base.Clear();
+            CountryCode = CountryCodeEx = CountryName = "";
+        }
+
         public void Query()
         {
             CountryCode = CountryCodeEx = CountryName = "";

@@ -32,6 +32,12 @@ namespace AxNetwork
         public int LastDuration { get; private set; }
         public int LastTtl { get; private set; }
 
+        public override void Clear()
+        {
+            base.Clear();
+            LastDuration = LastTtl = 0;
+        }
+
         public void Ping(string host, int timeout)
         {
             IPAddress address = Resolve(host), from;

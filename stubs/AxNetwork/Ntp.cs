@@ -31,6 +31,12 @@ namespace AxNetwork
         public int Second { get; private set; }
         public int LocalOffsetSeconds { get; private set; }
 
+        public override void Clear()
+        {
+            base.Clear();
+            Year = Month = Day = Hour = Minute = Second = LocalOffsetSeconds = 0;
+        }
+
         public void GetTime(string server)
         {
             Done("GetTime", Query(server));
