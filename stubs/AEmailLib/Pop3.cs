@@ -1,4 +1,4 @@
-// Small working replacement of the outside AEmailLib e-mail toolkit, which cant be had:
+// Small working replacement of the outside AEmailLib e-mail toolkit, which can't be had:
 // written from its callers in this repository. Pop3 hands the protocol on to MailKit.
 using System;
 using System.IO;

@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. DnsClient (NuGet) asks the server over UDP port 53
 // (TCP when the answer is truncated).
 using System;

@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. The GeoIP C library (libGeoIP.so.1) looks the
 // address up in Debian's country database (geoip-database); nothing is sent to the address.
 using System;

@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. The echo requests go out over a raw ICMP socket
 // (root): under Mono, System.Net.NetworkInformation.Ping gives the request's TTL as the reply's and
 // drops the "time exceeded" answers of routers, which the TTL error and the trace rest on.

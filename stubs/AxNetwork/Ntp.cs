@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. An SNTP client (RFC 4330) over UDP port 123.
 using System;
 using System.Linq;

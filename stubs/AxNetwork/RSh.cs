@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. It speaks rsh itself: TCP port 514 from a reserved
 // local port (so it must run as root), and a second connection back from the server for standard error.
 using System;

@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. It hands the SSH work on to SSH.NET.
 using System;
 using System.Collections.Generic;

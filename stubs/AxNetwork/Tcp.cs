@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. A TCP connection that sends and receives lines of
 // text; in telnet mode it refuses every option the server asks for and keeps telnet commands out
 // of the text.

@@ -1,4 +1,4 @@
-// Small working replacement of the outside AxNetwork network component, which cant be had:
+// Small working replacement of the outside AxNetwork network component, which can't be had:
 // written from its callers in this repository. Wake-on-LAN: the magic packet by UDP to port 9.
 using System;
 using System.Configuration;
