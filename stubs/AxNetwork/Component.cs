@@ -3,6 +3,9 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Threading;
 
 namespace AxNetwork
@@ -49,6 +52,19 @@ namespace AxNetwork
         public void Sleep(int ms)
         {
             Thread.Sleep(ms);
+        }
+
+        /// <summary>The host's address, IPv4 where it has one (only IPv4 when ipv4Only), or null when
+        /// the name doesn't resolve.</summary>
+        protected static IPAddress Resolve(string host, bool ipv4Only = false)
+        {
+            try
+            {
+                return System.Net.Dns.GetHostAddresses(host).OrderBy(a => a.AddressFamily != AddressFamily.InterNetwork)
+                    .FirstOrDefault(a => !ipv4Only || a.AddressFamily == AddressFamily.InterNetwork);
+            }
+            catch (SocketException) { return null; }
+            catch (ArgumentException) { return null; }
         }
 
         /// <summary>Sets LastError and appends the call and its result to LogFile when it is set.</summary>

@@ -64,13 +64,7 @@ namespace AxNetwork
         {
             records.Clear();
             next = 0;
-            IPAddress server = null;
-            try
-            {
-                server = Array.Find(System.Net.Dns.GetHostAddresses(Server ?? ""), a => a.AddressFamily == AddressFamily.InterNetwork);
-            }
-            catch (SocketException) { }
-            catch (ArgumentException) { }
+            IPAddress server = Resolve(Server ?? "", true);
             if (server == null)
             {
                 Done("Lookup", ERR_SERVERNOTRESOLVED);

@@ -67,13 +67,7 @@ namespace AxNetwork
         public void Query()
         {
             CountryCode = CountryCodeEx = CountryName = "";
-            IPAddress address = null;
-            try
-            {
-                address = Array.Find(Dns.GetHostAddresses(Host ?? ""), a => a.AddressFamily == AddressFamily.InterNetwork);
-            }
-            catch (SocketException) { }
-            catch (ArgumentException) { }
+            IPAddress address = Resolve(Host ?? "", true);
             if (address == null)
             {
                 Done("Query", (int)IPtoCountryErrors.ERR_HOSTNOTRESOLVED);

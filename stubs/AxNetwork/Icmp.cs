@@ -40,20 +40,12 @@ namespace AxNetwork
 
         public void Ping(string host, int timeout)
         {
-            IPAddress address = Resolve(host), from;
+            IPAddress address = Resolve(host ?? "", true), from;
             int time = 0, ttl = 0;
             int error = address == null ? ERR_HOSTNOTRESOLVED : Echo(address, Ttl, timeout, out from, out time, out ttl);
             LastDuration = error == 0 ? time : 0;
             LastTtl = error == 0 ? ttl : 0;
             Done("Ping", error);
-        }
-
-        /// <summary>The host's IPv4 address, or null when the name doesn't resolve to one.</summary>
-        internal static IPAddress Resolve(string host)
-        {
-            try { return Array.Find(Dns.GetHostAddresses(host ?? ""), a => a.AddressFamily == AddressFamily.InterNetwork); }
-            catch (SocketException) { return null; }
-            catch (ArgumentException) { return null; }
         }
 
         /// <summary>Sends one echo request with the given TTL and waits for its echo reply (0) or for
@@ -138,7 +130,7 @@ namespace AxNetwork
         {
             hop = 0;
             arrived = false;
-            destination = Icmp.Resolve(host);
+            destination = Resolve(host ?? "", true);
             if (destination == null)
             {
                 Done("FindFirstHop", Icmp.ERR_HOSTNOTRESOLVED);

@@ -44,16 +44,9 @@ namespace AxNetwork
 
         int Query(string server)
         {
-            IPAddress address;
-            try
-            {
-                var addresses = Dns.GetHostAddresses(server);
-                address = addresses.FirstOrDefault(a => a.AddressFamily == AddressFamily.InterNetwork) ?? addresses.First();
-            }
-            catch (Exception e) when (e is SocketException || e is ArgumentException || e is InvalidOperationException)
-            {
+            IPAddress address = Resolve(server);
+            if (address == null)
                 return ERR_HOST;
-            }
             byte[] request = new byte[48], reply;
             DateTime t1, t4;
             using (var udp = new UdpClient(address.AddressFamily))

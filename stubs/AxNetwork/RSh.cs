@@ -52,9 +52,8 @@ namespace AxNetwork
             var stderr = new MemoryStream();
             try
             {
-                IPAddress address;
-                try { address = Array.Find(Dns.GetHostAddresses(Host), a => a.AddressFamily == AddressFamily.InterNetwork) ?? Dns.GetHostAddresses(Host)[0]; }
-                catch (Exception) { Done("Run", ERR_CONNECT); return; }
+                IPAddress address = Resolve(Host);
+                if (address == null) { Done("Run", ERR_CONNECT); return; }
                 listener = Reserved(address.AddressFamily, null);
                 listener.Listen(1);
                 main = Reserved(address.AddressFamily, new IPEndPoint(address, 514));

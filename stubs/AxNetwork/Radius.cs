@@ -32,12 +32,8 @@ namespace AxNetwork
         /// <summary>Sends an Access-Request for the user; LastError is 0 when the server accepts it.</summary>
         public void CheckAccess(string host, string user, string password, string secret)
         {
-            IPAddress address;
-            try
-            {
-                address = Dns.GetHostAddresses(host).OrderBy(a => a.AddressFamily != AddressFamily.InterNetwork).First();
-            }
-            catch (Exception)
+            IPAddress address = Resolve(host);
+            if (address == null)
             {
                 Done("CheckAccess", ERR_RADIUS_HOST);
                 return;

@@ -77,7 +77,7 @@ namespace AxNetwork
         public void Open(string agent, string community, int port)
         {
             Close();
-            IPAddress address = Snmp.Resolve(agent);
+            IPAddress address = Resolve(agent);
             if (address == null)
             {
                 Done("Open", Snmp.ERR_HOST);
@@ -229,7 +229,7 @@ namespace AxNetwork
         public void Send(ref object trap)
         {
             var snmpTrap = (SnmpTrap)trap;
-            IPAddress address = Snmp.Resolve(snmpTrap.Host);
+            IPAddress address = Resolve(snmpTrap.Host);
             if (address == null)
             {
                 Done("Send", Snmp.ERR_HOST);
@@ -309,13 +309,6 @@ namespace AxNetwork
             for (int i = 0; i < entry.Length; i++)
                 names[entry[i]] = "1.3.6.1.2.1.1.9.1." + (i + 1);
             return names;
-        }
-
-        public static IPAddress Resolve(string host)
-        {
-            try { return Dns.GetHostAddresses(host).OrderBy(a => a.AddressFamily != AddressFamily.InterNetwork).FirstOrDefault(); }
-            catch (SocketException) { return null; }
-            catch (ArgumentException) { return null; }
         }
 
         /// <summary>"system.sysName.0", "SNMPv2-MIB::sysName.0" or ".1.3.6.1.2.1.1.5.0" as dotted numbers; null for an unknown name.</summary>

@@ -74,16 +74,9 @@ namespace AxNetwork
         /// <summary>Resolves the host, runs one transfer on a fresh socket and returns its error code.</summary>
         int Session(string host, Action transfer)
         {
-            IPAddress address;
-            try
-            {
-                var addresses = Dns.GetHostAddresses(host);
-                address = addresses.FirstOrDefault(a => a.AddressFamily == AddressFamily.InterNetwork) ?? addresses.First();
-            }
-            catch (Exception e) when (e is SocketException || e is ArgumentException || e is InvalidOperationException)
-            {
+            IPAddress address = Resolve(host);
+            if (address == null)
                 return ERR_HOST;
-            }
             try
             {
                 using (udp = new UdpClient(address.AddressFamily))
