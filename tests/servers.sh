@@ -17,6 +17,31 @@ map_hosts() {
   done
 }
 
+# Shared by the files of servers.d: whether the process of a pid file runs; stop it and wait
+# until it has gone; an inetd instance of its own in DIR for one config LINE, ready when PORT answers.
+alive() { [ -s "$1" ] && kill -0 "$(cat "$1")" 2>/dev/null; }
+
+stop_pid() {
+  local pid; pid="$(cat "$1" 2>/dev/null)" || return 0
+  kill "$pid" 2>/dev/null; for _ in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
+  rm -f "$1"
+}
+
+inetd_start() {
+  local dir="$1" port="$2"
+  alive "$dir/inetd.pid" && return 0
+  mkdir -p "$dir"
+  echo "$3" > "$dir/inetd.conf"
+  setsid /usr/sbin/inetd -i "$dir/inetd.conf" > "$dir/inetd.log" 2>&1 < /dev/null &
+  echo $! > "$dir/inetd.pid"
+  for _ in $(seq 50); do
+    alive "$dir/inetd.pid" || return 1
+    (: < /dev/tcp/127.0.0.1/$port) 2>/dev/null && return 0
+    sleep 0.1
+  done
+  return 1
+}
+
 names() {
   if [ $# -gt 0 ]; then echo "$@"; else for f in "$here"/servers.d/*.sh; do basename "$f" .sh; done; fi
 }

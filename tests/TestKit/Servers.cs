@@ -6,15 +6,21 @@ public static class Servers
     static readonly HashSet<string> started = new();
 
     /// <summary>Starts the named server of tests/servers.d once for this test run.</summary>
-    public static void Start(string name)
+    public static void Start(string name) => StartOnce("server " + name, "bash tests/servers.sh start " + name);
+
+    /// <summary>Runs a start command once for this test run under its key; throws with its output when it fails.</summary>
+    internal static void StartOnce(string key, string command)
     {
         lock (started)
         {
-            if (!started.Add(name))
+            if (!started.Add(key))
                 return;
-            var output = Programs.Shell("bash tests/servers.sh start " + name + "; echo exit=$?", 300);
+            var output = Programs.Shell(command + "; echo exit=$?", 300);
             if (!output.TrimEnd().EndsWith("exit=0"))
-                throw new InvalidOperationException("server " + name + " did not start:\n" + output);
+            {
+                started.Remove(key);
+                throw new InvalidOperationException(key + " did not start:\n" + output);
+            }
         }
     }
 
@@ -22,7 +28,7 @@ public static class Servers
     {
         lock (started)
         {
-            started.Remove(name);
+            started.Remove("server " + name);
             Programs.Shell("bash tests/servers.sh stop " + name);
         }
     }

@@ -11,8 +11,6 @@ namespace TestKit;
 /// </summary>
 public class WebPage
 {
-    static readonly HashSet<string> started = new();
-
     readonly HttpClient client;
     readonly List<Field> fields = new();
     Uri url;
@@ -33,18 +31,7 @@ public class WebPage
     public static WebPage Open(string siteFolder, string page)
     {
         var port = Port(siteFolder);
-        lock (started)
-        {
-            if (started.Add(siteFolder))
-            {
-                var output = Programs.Shell("AXNETWORK_WOL_BROADCAST=127.0.0.1 bash site.sh start " + siteFolder + " " + port + "; echo exit=$?", 300);
-                if (!output.TrimEnd().EndsWith("exit=0"))
-                {
-                    started.Remove(siteFolder);
-                    throw new InvalidOperationException("site " + siteFolder + " did not start:\n" + output);
-                }
-            }
-        }
+        Servers.StartOnce("site " + siteFolder, "AXNETWORK_WOL_BROADCAST=127.0.0.1 bash site.sh start " + siteFolder + " " + port);
         var webPage = new WebPage(new Uri("http://127.0.0.1:" + port + "/" + page));
         webPage.Send(new HttpRequestMessage(HttpMethod.Get, webPage.url));
         return webPage;

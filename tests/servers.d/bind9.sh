@@ -5,7 +5,7 @@
 dir="$STATE/bind9"
 
 start() {
-  [ -f "$dir/named.pid" ] && kill -0 "$(cat "$dir/named.pid")" 2>/dev/null && return 0
+  alive "$dir/named.pid" && return 0
   mkdir -p "$dir"
   cat > "$dir/named.conf" <<CONF
 options {
@@ -46,6 +46,5 @@ ZONE
 }
 
 stop() {
-  [ -f "$dir/named.pid" ] && kill "$(cat "$dir/named.pid")" 2>/dev/null || true
-  rm -f "$dir/named.pid"
+  stop_pid "$dir/named.pid"
 }

@@ -6,7 +6,7 @@ chrony_pid="$chrony_dir/chronyd.pid"
 
 start() {
   map_hosts ntp.example
-  [ -f "$chrony_pid" ] && kill -0 "$(cat "$chrony_pid")" 2>/dev/null && return 0
+  alive "$chrony_pid" && return 0
   mkdir -p "$chrony_dir"
   cat > "$chrony_dir/chrony.conf" <<CONF
 local stratum 8
@@ -22,6 +22,5 @@ CONF
 }
 
 stop() {
-  [ -f "$chrony_pid" ] && kill "$(cat "$chrony_pid")" 2>/dev/null || true
-  rm -f "$chrony_pid"
+  stop_pid "$chrony_pid"
 }

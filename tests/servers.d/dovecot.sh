@@ -4,7 +4,7 @@
 dir="$STATE/dovecot"
 
 start() {
-  [ -f "$dir/run/master.pid" ] && kill -0 "$(cat "$dir/run/master.pid")" 2>/dev/null && return 0
+  alive "$dir/run/master.pid" && return 0
   mkdir -p "$dir/run" "$dir/state" "$dir/home/Maildir/new" "$dir/home/Maildir/cur" "$dir/home/Maildir/tmp"
   [ -f "$dir/cert.pem" ] || openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj /CN=localhost \
     -keyout "$dir/key.pem" -out "$dir/cert.pem" 2>/dev/null
@@ -53,9 +53,5 @@ CONF
 }
 
 stop() {
-  local pid
-  pid=$(cat "$dir/run/master.pid" 2>/dev/null) || return 0
-  kill "$pid" 2>/dev/null
-  for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
-  rm -f "$dir/run/master.pid"
+  stop_pid "$dir/run/master.pid"
 }

@@ -5,7 +5,7 @@
 dir="$STATE/freeradius"
 
 start() {
-  [ -f "$dir/radiusd.pid" ] && kill -0 "$(cat "$dir/radiusd.pid")" 2>/dev/null && return 0
+  alive "$dir/radiusd.pid" && return 0
   mkdir -p "$dir"
   cat > "$dir/users" <<'USERS'
 demo Cleartext-Password := "<DEMO_PASSWORD>"
@@ -59,9 +59,5 @@ CONF
 }
 
 stop() {
-  local pid
-  pid=$(cat "$dir/radiusd.pid" 2>/dev/null) || return 0
-  kill "$pid" 2>/dev/null
-  for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
-  rm -f "$dir/radiusd.pid"
+  stop_pid "$dir/radiusd.pid"
 }

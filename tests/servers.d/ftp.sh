@@ -4,7 +4,7 @@
 dir="$STATE/ftp"
 
 start() {
-  [ -f "$dir/pid" ] && kill -0 "$(cat "$dir/pid")" 2>/dev/null && return 0
+  alive "$dir/pid" && return 0
   mkdir -p "$dir/root/upload"
   setsid /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p 21 -u ftpuser -P ftppass -w -d "$dir/root" \
     > "$dir/log" 2>&1 < /dev/null &
@@ -14,9 +14,5 @@ start() {
 }
 
 stop() {
-  local pid
-  pid=$(cat "$dir/pid" 2>/dev/null) || return 0
-  kill "$pid" 2>/dev/null
-  for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
-  rm -f "$dir/pid"
+  stop_pid "$dir/pid"
 }

@@ -4,10 +4,8 @@
 # packages: nginx libnginx-mod-http-echo
 dir="$STATE/nginx-80"
 
-running() { [ -s "$dir/nginx.pid" ] && kill -0 "$(cat "$dir/nginx.pid")" 2>/dev/null; }
-
 start() {
-  running && return 0
+  alive "$dir/nginx.pid" && return 0
   mkdir -p "$dir/www/network-component/demopage" "$dir/temp"
   echo '<html><body><h1>Demo page</h1><p>Network component demo page.</p></body></html>' \
     > "$dir/www/network-component/demopage/index.html"
@@ -40,11 +38,10 @@ http {
 }
 EOF
   nginx -c "$dir/nginx.conf" -e "$dir/error.log"
-  for _ in $(seq 50); do running && return 0; sleep 0.1; done
+  for _ in $(seq 50); do alive "$dir/nginx.pid" && return 0; sleep 0.1; done
   return 1
 }
 
 stop() {
-  running && kill "$(cat "$dir/nginx.pid")"
-  rm -f "$dir/nginx.pid"
+  stop_pid "$dir/nginx.pid"
 }

@@ -4,26 +4,15 @@
 # packages: rsh-server openbsd-inetd
 dir="$STATE/rshd"
 
-running() { [ -s "$dir/inetd.pid" ] && kill -0 "$(cat "$dir/inetd.pid")" 2>/dev/null; }
-
 start() {
-  running && return 0
+  alive "$dir/inetd.pid" && return 0
   mkdir -p "$dir/home"
   id rshuser >/dev/null 2>&1 || useradd -M -d "$dir/home" -s /bin/sh rshuser
   printf 'localhost rshuser\n127.0.0.1 rshuser\n' > "$dir/home/.rhosts"
   chown -R rshuser: "$dir/home" && chmod 700 "$dir/home" && chmod 600 "$dir/home/.rhosts"
-  echo '127.0.0.1:shell stream tcp nowait root /usr/sbin/in.rshd in.rshd' > "$dir/inetd.conf"
-  setsid /usr/sbin/inetd -i "$dir/inetd.conf" > "$dir/inetd.log" 2>&1 < /dev/null &
-  echo $! > "$dir/inetd.pid"
-  for _ in $(seq 50); do
-    running || return 1
-    (: < /dev/tcp/127.0.0.1/514) 2>/dev/null && return 0
-    sleep 0.1
-  done
-  return 1
+  inetd_start "$dir" 514 '127.0.0.1:shell stream tcp nowait root /usr/sbin/in.rshd in.rshd'
 }
 
 stop() {
-  running && kill "$(cat "$dir/inetd.pid")"
-  rm -f "$dir/inetd.pid"
+  stop_pid "$dir/inetd.pid"
 }

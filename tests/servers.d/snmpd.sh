@@ -3,7 +3,7 @@
 # packages: snmpd
 SNMPD_DIR="$STATE/snmpd"
 start() {
-  [ -f "$SNMPD_DIR/pid" ] && kill -0 "$(cat "$SNMPD_DIR/pid")" 2>/dev/null && return 0
+  alive "$SNMPD_DIR/pid" && return 0
   mkdir -p "$SNMPD_DIR"
   cat > "$SNMPD_DIR/snmpd.conf" <<CONF
 agentAddress udp:127.0.0.1:161
@@ -25,7 +25,5 @@ CONF
   return 1
 }
 stop() {
-  local pid; pid="$(cat "$SNMPD_DIR/pid" 2>/dev/null)" || return 0
-  kill "$pid" 2>/dev/null; for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
-  rm -f "$SNMPD_DIR/pid"
+  stop_pid "$SNMPD_DIR/pid"
 }

@@ -3,7 +3,7 @@
 # packages: snmptrapd
 TRAPD_DIR="$STATE/snmptrapd"
 start() {
-  [ -f "$TRAPD_DIR/pid" ] && kill -0 "$(cat "$TRAPD_DIR/pid")" 2>/dev/null && return 0
+  alive "$TRAPD_DIR/pid" && return 0
   mkdir -p "$TRAPD_DIR"
   printf 'snmpTrapdAddr udp:127.0.0.1:162\nauthCommunity log traptest\n' > "$TRAPD_DIR/snmptrapd.conf"
   SNMP_PERSISTENT_DIR="$TRAPD_DIR" MIBS= snmptrapd -C -c "$TRAPD_DIR/snmptrapd.conf" -p "$TRAPD_DIR/pid" \
@@ -12,7 +12,5 @@ start() {
   return 1
 }
 stop() {
-  local pid; pid="$(cat "$TRAPD_DIR/pid" 2>/dev/null)" || return 0
-  kill "$pid" 2>/dev/null; for i in $(seq 25); do kill -0 "$pid" 2>/dev/null || break; sleep 0.2; done
-  rm -f "$TRAPD_DIR/pid"
+  stop_pid "$TRAPD_DIR/pid"
 }

@@ -3,10 +3,8 @@
 # packages: openssh-server openssh-sftp-server
 dir="$STATE/sshd"
 
-running() { [ -s "$dir/sshd.pid" ] && kill -0 "$(cat "$dir/sshd.pid")" 2>/dev/null; }
-
 start() {
-  running && return 0
+  alive "$dir/sshd.pid" && return 0
   mkdir -p "$dir/home/.ssh" /run/sshd
   [ -f "$dir/host_key" ] || ssh-keygen -q -t ed25519 -N '' -f "$dir/host_key"
   [ -f "$dir/id_ed25519" ] || ssh-keygen -q -t ed25519 -N '' -f "$dir/id_ed25519"
@@ -26,13 +24,12 @@ Subsystem sftp /usr/lib/openssh/sftp-server
 CONF
   /usr/sbin/sshd -f "$dir/sshd_config" -E "$dir/sshd.log" || return 1
   for _ in $(seq 50); do
-    running && (: < /dev/tcp/127.0.0.1/2222) 2>/dev/null && return 0
+    alive "$dir/sshd.pid" && (: < /dev/tcp/127.0.0.1/2222) 2>/dev/null && return 0
     sleep 0.1
   done
   return 1
 }
 
 stop() {
-  running && kill "$(cat "$dir/sshd.pid")"
-  rm -f "$dir/sshd.pid"
+  stop_pid "$dir/sshd.pid"
 }

@@ -5,7 +5,7 @@ tftp_root="$STATE/tftp"
 tftp_pid="$STATE/tftpd.pid"
 
 start() {
-  [ -f "$tftp_pid" ] && kill -0 "$(cat "$tftp_pid")" 2>/dev/null && return 0
+  alive "$tftp_pid" && return 0
   mkdir -p "$tftp_root/network-component"
   chmod 777 "$tftp_root" "$tftp_root/network-component"
   for i in $(seq 1 30); do echo "Line $i of the readme that the TFTP tests download in blocks."; done \
@@ -17,6 +17,5 @@ start() {
 }
 
 stop() {
-  [ -f "$tftp_pid" ] && kill "$(cat "$tftp_pid")" 2>/dev/null || true
-  rm -f "$tftp_pid"
+  stop_pid "$tftp_pid"
 }
