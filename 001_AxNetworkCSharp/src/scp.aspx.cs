@@ -60,7 +60,8 @@ namespace AxNetworkCSharp
             ScpClient.Password = ctlPassword.Text;
             ScpClient.AcceptHostKey = true;
 
-            ScpClient.CopyToLocal(ctlRemoteFile.Text, ctlLocalFile.Text);
+            // The local file stays in the temporary folder: only its name is taken from the box.
+            ScpClient.CopyToLocal(ctlRemoteFile.Text, Path.Combine(Path.GetTempPath(), Path.GetFileName(ctlLocalFile.Text)));
 
             ctlProtocolError.Text = ScpClient.ProtocolError;
             ctlResult.Text = String.Format("{0}: {1}", ScpClient.LastError, ScpClient.GetErrorDescription(ScpClient.LastError));
@@ -77,7 +78,7 @@ namespace AxNetworkCSharp
             ScpClient.Password = ctlPassword.Text;
             ScpClient.AcceptHostKey = true;
 
-            ScpClient.CopyToRemote(ctlLocalFile.Text, 
+            ScpClient.CopyToRemote(Path.Combine(Path.GetTempPath(), Path.GetFileName(ctlLocalFile.Text)), 
                 ctlRemoteFile.Text
                 );
 

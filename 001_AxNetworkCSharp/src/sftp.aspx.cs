@@ -58,7 +58,8 @@ namespace AxNetworkCSharp
 
             if (objSftp.LastError == 0)
             {
-                objSftp.GetFile(ctlRemoteFile.Text, ctlLocalFile.Text);
+                // The local file stays in the temporary folder: only its name is taken from the box.
+                objSftp.GetFile(ctlRemoteFile.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetFileName(ctlLocalFile.Text)));
             }
             ctlResult.Text = string.Format("{0}: {1}", objSftp.LastError, objSftp.GetErrorDescription(objSftp.LastError));
             objSftp.Disconnect();
@@ -76,7 +77,7 @@ namespace AxNetworkCSharp
 
             if (objSftp.LastError == 0)
             {   
-                objSftp.PutFile(ctlLocalFile.Text, ctlRemoteFile.Text);
+                objSftp.PutFile(System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetFileName(ctlLocalFile.Text)), ctlRemoteFile.Text);
             }
             ctlResult.Text = string.Format("{0}: {1}", objSftp.LastError, objSftp.GetErrorDescription(objSftp.LastError));
             objSftp.Disconnect();

@@ -71,8 +71,12 @@ namespace AxNetworkCSharp
                 nLastError = objSnmpManager.LastError;
             }
 
-            SnmpObject snmpObj = (SnmpObject)objSnmpManager.Get(ctlOID.Text);
-            nLastError = objSnmpManager.LastError;
+            SnmpObject snmpObj = null;
+            if (nLastError == 0)
+            {
+                snmpObj = (SnmpObject)objSnmpManager.Get(ctlOID.Text);
+                nLastError = objSnmpManager.LastError;
+            }
 
             if (nLastError == 0)
             {
@@ -102,8 +106,12 @@ namespace AxNetworkCSharp
                 nLastError = objSnmpManager.LastError;
             }
 
-            SnmpObject snmpObj = (SnmpObject)objSnmpManager.Get(ctlOID.Text);
-            nLastError = objSnmpManager.LastError;
+            SnmpObject snmpObj = null;
+            if (nLastError == 0)
+            {
+                snmpObj = (SnmpObject)objSnmpManager.Get(ctlOID.Text);
+                nLastError = objSnmpManager.LastError;
+            }
 
             if (nLastError == 0)
             {
@@ -215,11 +223,14 @@ namespace AxNetworkCSharp
             snmpObj.OID = ctlOID.Text;
             snmpObj.Type = GetTypeNwConstant(ctlDataType.Text);
 
-            object newSnmpObj = snmpObj;
-            objSnmpManager.Set(ref newSnmpObj);
+            if (nLastError == 0)
+            {
+                object newSnmpObj = snmpObj;
+                objSnmpManager.Set(ref newSnmpObj);
 
-            snmpObj = (SnmpObject)newSnmpObj; 
-            nLastError = objSnmpManager.LastError;
+                snmpObj = (SnmpObject)newSnmpObj; 
+                nLastError = objSnmpManager.LastError;
+            }
 
             if (nLastError == 0)
             {

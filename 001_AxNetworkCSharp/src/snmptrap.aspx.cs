@@ -70,6 +70,7 @@ namespace AxNetworkCSharp
             objSnmpTrapManager.Clear();
             objSnmpTrapManager.ProtocolVersion = (ctlProtocol.SelectedItem.Text == "SNMP v1") ?
                 objConstants.nwSNMP_VERSION_V1 : objConstants.nwSNMP_VERSION_V2C;
+            int nPort = int.Parse(ctlPort.Text);
             objSnmpTrapManager.Initialize();
 
             int nLastError = objSnmpTrapManager.LastError;
@@ -81,7 +82,7 @@ namespace AxNetworkCSharp
                 objSnmpTrap.Clear();
                 objSnmpTrap.Host = ctlAgent.Text;
                 objSnmpTrap.Community = ctlCommunity.Text;
-                objSnmpTrap.Port = int.Parse(ctlPort.Text);
+                objSnmpTrap.Port = nPort;
                 
                 objObject.Clear();
                 objObject.OID = ctlOID.Text;

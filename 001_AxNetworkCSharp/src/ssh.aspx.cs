@@ -73,13 +73,13 @@ namespace AxNetworkCSharp
             objSsh.Password = ctlPassword.Text;
             objSsh.PrivateKeyFile = ctlPrivateKeyFile.Text;
             objSsh.ConnectTimeout = Int32.Parse(ctlConnectTimeout.Text);
+            objSsh.CommandTimeout = Int32.Parse(ctlCommandTimeout.Text);
             objSsh.OpenSession();
 			
             ctlResult.Text = string.Format("{0}: {1}", objSsh.LastError, 
                 objSsh.GetErrorDescription(objSsh.LastError));
             if (objSsh.LastError == 0)
             {
-                objSsh.CommandTimeout = Int32.Parse(ctlCommandTimeout.Text);
                 objSsh.Command = ctlCommand.Text;
                 objSsh.ExecuteCommand();
 				

@@ -37,7 +37,8 @@ namespace AxNetworkCSharp
             objTftp.Clear();
             objTftp.HostPort = int.Parse(ctlPort.Text);
             objTftp.BinaryTransfer = true;
-            objTftp.Get(ctlHost.Text, ctlRemoteFile.Text, ctlLocalFile.Text);
+            // The local file stays in the temporary folder: only its name is taken from the box.
+            objTftp.Get(ctlHost.Text, ctlRemoteFile.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetFileName(ctlLocalFile.Text)));
             ctlResult.Text = String.Format("{0}: {1}", objTftp.LastError, objTftp.GetErrorDescription(objTftp.LastError));
         }
 
@@ -46,7 +47,7 @@ namespace AxNetworkCSharp
             objTftp.Clear();
             objTftp.HostPort = int.Parse(ctlPort.Text);
             objTftp.BinaryTransfer = true;
-            objTftp.Put(ctlHost.Text, ctlLocalFile.Text, ctlRemoteFile.Text);
+            objTftp.Put(ctlHost.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetFileName(ctlLocalFile.Text)), ctlRemoteFile.Text);
             ctlResult.Text = String.Format("{0}: {1}", objTftp.LastError, objTftp.GetErrorDescription(objTftp.LastError));
         }
         public AxNetwork.TftpServer objTftp = new AxNetwork.TftpServer();

@@ -67,7 +67,8 @@ namespace AxNetworkCSharp
         //---------------------------------------------------------------------
         protected void Page_Load(object sender, EventArgs e)
         {
-            if (!IsPostBack)
+            // A first visit, or a postback whose session has expired, starts afresh.
+            if (!IsPostBack || Session[SESSION_OBJ_VMWARE] == null)
             {
                 objConstants = new NwConstantsClass();
                 Session[SESSION_OBJ_CONSTANTS] = objConstants;
@@ -314,7 +315,8 @@ namespace AxNetworkCSharp
         //---------------------------------------------------------------------
         protected void ctlRefreshCounters_Click(object sender, EventArgs e)
         {
-            if (!bConnected)
+            // In VM mode with no machine listed there is no machine to ask for.
+            if (!bConnected || (!bMonitorHost && ctlVirtualMachines.SelectedIndex < 0))
                 return;
 
             int val = 0;

@@ -65,7 +65,8 @@ namespace AxNetworkCSharp
 
         protected void Page_Load(object sender, EventArgs e)
         {		
-            if (!IsPostBack)
+            // A first visit, or a postback whose session has expired, starts afresh.
+            if (!IsPostBack || Session[SESSION_OBJ_XEN] == null)
             {				
                 //
                 // NwConstants
@@ -295,6 +296,10 @@ namespace AxNetworkCSharp
             int nData = 0;
             string strData = "N/A";
             XenCounter counter;
+
+            // In VM mode with no machine listed there is no machine to ask for.
+            if (!bMonitorHost && ctlVirtualMachines.SelectedIndex < 0)
+                return;
 
             // Loop through all counters.
             for (int i = 0; i < lstCounters.Count; i++)

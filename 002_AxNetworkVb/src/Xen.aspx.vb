@@ -38,7 +38,8 @@ Partial Public Class Xen
     Dim bMonitorHost As Boolean
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        If Page.IsPostBack = False Then
+        ' A first visit, or a postback whose session has expired, starts afresh.
+        If Page.IsPostBack = False OrElse Session(SESSION_OBJ_XEN) Is Nothing Then
             objConstants = New AxNetwork.NwConstants
             Session(SESSION_OBJ_CONSTANTS) = objConstants
 
@@ -226,6 +227,11 @@ Partial Public Class Xen
         Dim objCounter As XenCounter
         Dim drCounter As DataRow
         Dim strFormattedValue As String
+
+        ' In VM mode with no machine listed there is no machine to ask for.
+        If bMonitorHost = False And ctlVirtualMachines.SelectedIndex < 0 Then
+            Return
+        End If
 
         ' Row nIndex holds counter nIndex because ShowCounters added the rows in list order, so
         ' the list and the table must keep the same order and count.

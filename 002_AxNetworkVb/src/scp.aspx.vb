@@ -26,7 +26,8 @@ Public Class ScpPage
         objScp.UserName = ctlUser.Text
         objScp.Password = ctlPassword.Text
         objScp.AcceptHostKey = True
-        objScp.CopyToLocal(ctlRemoteFile.Text, ctlLocalFile.Text)
+        ' The local file stays in the temporary folder: only its name is taken from the box.
+        objScp.CopyToLocal(ctlRemoteFile.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath, System.IO.Path.GetFileName(ctlLocalFile.Text)))
         ctlResult.Text = String.Format("{0}: {1}", objScp.LastError, objScp.GetErrorDescription(objScp.LastError))
     End Sub
 
@@ -38,7 +39,7 @@ Public Class ScpPage
         objScp.UserName = ctlUser.Text
         objScp.Password = ctlPassword.Text
         objScp.AcceptHostKey = True
-        objScp.CopyToRemote(ctlLocalFile.Text, ctlRemoteFile.Text)
+        objScp.CopyToRemote(System.IO.Path.Combine(System.IO.Path.GetTempPath, System.IO.Path.GetFileName(ctlLocalFile.Text)), ctlRemoteFile.Text)
         ctlResult.Text = String.Format("{0}: {1}", objScp.LastError, objScp.GetErrorDescription(objScp.LastError))
 
     End Sub

@@ -29,7 +29,8 @@ Public Class SftpPage
         objSftp.Connect()
 
         If objSftp.LastError = 0 Then
-            objSftp.GetFile(ctlRemoteFile.Text, ctlLocalFile.Text)
+            ' The local file stays in the temporary folder: only its name is taken from the box.
+            objSftp.GetFile(ctlRemoteFile.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath, System.IO.Path.GetFileName(ctlLocalFile.Text)))
         End If
 
         ctlResult.Text = String.Format("{0}: {1}", objSftp.LastError, objSftp.GetErrorDescription(objSftp.LastError))

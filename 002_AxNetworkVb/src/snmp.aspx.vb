@@ -69,8 +69,11 @@ Inherits System.Web.UI.Page
             nLError = objSnmpManager.LastError
         End If
 
-        Dim objSnmpObj As AxNetwork.SnmpObject = objSnmpManager.Get(ObjectIdBox.Text)
-        nLError = objSnmpManager.LastError
+        Dim objSnmpObj As AxNetwork.SnmpObject = Nothing
+        If (nLError = 0) Then
+            objSnmpObj = objSnmpManager.Get(ObjectIdBox.Text)
+            nLError = objSnmpManager.LastError
+        End If
 
         If (nLError = 0) Then
             ObjectIdBox.Text = objSnmpObj.OID
@@ -102,8 +105,11 @@ Inherits System.Web.UI.Page
             nLError = objSnmpManager.LastError
         End If
 
-        Dim objSnmpObj As AxNetwork.SnmpObject = objSnmpManager.Get(ObjectIdBox.Text)
-        nLError = objSnmpManager.LastError
+        Dim objSnmpObj As AxNetwork.SnmpObject = Nothing
+        If (nLError = 0) Then
+            objSnmpObj = objSnmpManager.Get(ObjectIdBox.Text)
+            nLError = objSnmpManager.LastError
+        End If
 
         If (nLError = 0) Then
             objSnmpObj = objSnmpManager.GetNext()
@@ -211,9 +217,11 @@ Inherits System.Web.UI.Page
         objSnmpObj.OID = ObjectIdBox.Text
         objSnmpObj.Type = GetTypeNwConstant(ctlDataType.Text)
 
-        objSnmpManager.Set(objSnmpObj)
+        If (nLError = 0) Then
+            objSnmpManager.Set(objSnmpObj)
 
-        nLError = objSnmpManager.LastError
+            nLError = objSnmpManager.LastError
+        End If
 
         If (nLError = 0) Then
             ctlDataType.Text = Me.GetTypeString(objSnmpObj.Type)

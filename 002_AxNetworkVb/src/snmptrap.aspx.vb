@@ -55,6 +55,9 @@ Public Class snmptrap
             objSnmpTrapManager.ProtocolVersion = objConstants.nwSNMP_VERSION_V2C
         End If
 
+        ' An empty or non-numeric port throws FormatException here, before Initialize, instead of
+        ' producing a result code.
+        Dim nPort As Integer = Integer.Parse(ctlPort.Text)
         objSnmpTrapManager.Initialize()
         ' Each later step runs only while the code is still 0, so the first nonzero LastError is
         ' the one shown.
@@ -68,9 +71,7 @@ Public Class snmptrap
             objTrap.Clear()
             objTrap.Host = ctlAgent.Text
             objTrap.Community = ctlCommunity.Text
-            ' An empty or non-numeric port throws FormatException here instead of producing a
-            ' result code.
-            objTrap.Port = Integer.Parse(ctlPort.Text)
+            objTrap.Port = nPort
 
             objObject.Clear()
             objObject.OID = ctlOID.Text

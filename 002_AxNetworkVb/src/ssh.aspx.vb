@@ -39,13 +39,13 @@ Public Class ssh
         objSsh.Password = ctlPassword.Text
         objSsh.PrivateKeyFile = ctlPrivateKeyFile.Text
         objSsh.ConnectTimeout = Integer.Parse(ctlConnectTimeout.Text)
+        objSsh.CommandTimeout = Integer.Parse(ctlCommandTimeout.Text)
         objSsh.OpenSession()
 
         ctlResult.Text = String.Format("{0}: {1}", objSsh.LastError, objSsh.GetErrorDescription(objSsh.LastError))
 
         If objSsh.LastError = 0 Then
             objSsh.Command = ctlCommand.Text
-            objSsh.CommandTimeout = Integer.Parse(ctlCommandTimeout.Text)
             objSsh.ExecuteCommand()
 
             ctlResult.Text = String.Format("{0}: {1}", objSsh.LastError, objSsh.GetErrorDescription(objSsh.LastError))

@@ -22,7 +22,8 @@ Public Partial Class tftp
         objTftp.HostPort = Int32.Parse(ctlPort.Text)
         objTftp.BinaryTransfer = True
 
-        objTftp.Get(ctlHost.Text, ctlRemoteFile.Text, ctlLocalFile.Text)
+        ' The local file stays in the temporary folder: only its name is taken from the box.
+        objTftp.Get(ctlHost.Text, ctlRemoteFile.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath, System.IO.Path.GetFileName(ctlLocalFile.Text)))
 
         ctlResult.Text = String.Format("{0}: {1}", objTftp.LastError, objTftp.GetErrorDescription(objTftp.LastError))
     End Sub
@@ -32,7 +33,7 @@ Public Partial Class tftp
         objTftp.HostPort = Int32.Parse(ctlPort.Text)
         objTftp.BinaryTransfer = True
 
-        objTftp.Put(ctlHost.Text, ctlLocalFile.Text, ctlRemoteFile.Text)
+        objTftp.Put(ctlHost.Text, System.IO.Path.Combine(System.IO.Path.GetTempPath, System.IO.Path.GetFileName(ctlLocalFile.Text)), ctlRemoteFile.Text)
 
         ctlResult.Text = String.Format("{0}: {1}", objTftp.LastError, objTftp.GetErrorDescription(objTftp.LastError))
     End Sub

@@ -24,7 +24,8 @@ Partial Public Class vmware
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' First visit only: creates the session state. Later postbacks read it back, so every key
         ' set here must also be restored in the Else branch.
-        If Not (IsPostBack) Then
+        ' A first visit, or a postback whose session has expired, starts afresh.
+        If Not (IsPostBack) OrElse Session.Item(SESSION_OBJ_VMWARE) Is Nothing Then
 
             ' Must exist before LoadCounters, which reads its counter identifiers.
             objConstants = New AxNetwork.NwConstants
@@ -208,7 +209,8 @@ Partial Public Class vmware
     Protected Sub ctlRefreshCounters_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctlRefreshCounters.Click
         Dim nData As Integer = 0
 
-        If Not (bConnected) Then
+        ' In VM mode with no machine listed there is no machine to ask for.
+        If Not (bConnected) OrElse (Not (bMonitorHost) AndAlso ctlVirtualMachines.SelectedIndex < 0) Then
             Return
         End If
 

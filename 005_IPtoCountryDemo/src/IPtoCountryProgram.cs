@@ -86,8 +86,10 @@ namespace IPtoCountryDemo
             {
                 Console.Write("  > ");
                 strInput = Console.ReadLine();
-                // A blank line leaves strResult unchanged. At end of input ReadLine returns null,
-                // so Length would throw here.
+                // At end of input ReadLine returns null: the answer is as a blank line's.
+                if (strInput == null)
+                    break;
+                // A blank line leaves strResult unchanged.
                 if (strInput.Length > 0)
                 {
                     strResult = strInput;

@@ -79,8 +79,10 @@ namespace TftpGetDemo
             do
             {
                 Console.Write("  > ");
-                // ReadLine returns null at end of input, and the Length check would then throw.
+                // ReadLine returns null at end of input: the answer is as a blank line's.
                 txt = Console.ReadLine();
+                if (txt == null)
+                    break;
                 if (txt.Length > 0)
                 {
                     value = txt;

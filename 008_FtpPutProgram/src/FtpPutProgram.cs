@@ -87,6 +87,8 @@ namespace FtpPutProgram {
             do {
                   System.Console.Write("  > ");
                   strInput = System.Console.ReadLine();
+                  if (strInput == null)
+                      break;
                   // A blank line leaves strBuffer unchanged, so it never overwrites an earlier
                   // value with empty text.
                   if ((strInput.Length > 0)) {

@@ -89,6 +89,8 @@ namespace RadiusProgram
             {
                 Console.Write("  > ");
                 strValue = Console.ReadLine();
+                if (strValue == null)
+                    break;
                 if (strValue.Length > 0)
                 {
                     strSelection = strValue;

@@ -66,6 +66,7 @@ Module NtpProgram
         Do
             Console.Write("  > ")
             strLine = Console.ReadLine()
+            If strLine Is Nothing Then Exit Do
             If (strLine.Length > 0) Then
                 strValue = strLine
             End If

@@ -101,6 +101,8 @@ namespace XenDemo
 			{
 				Console.Write("  > ");
 				strInput = Console.ReadLine();
+				if (strInput == null)
+					break;
 				if (strInput.Length > 0)
 					strValue = strInput;
 			} while (strValue == "" && (bAllowEmpty == false && strDefaultValue == ""));

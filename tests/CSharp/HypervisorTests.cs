@@ -123,4 +123,19 @@ public class HypervisorPageTests
         Assert.Equal("7140 MB", Cell(page, "Disk Available (MB)"));
         Disconnect(page);
     }
+
+    [Theory]
+    [InlineData("xen.aspx")]
+    [InlineData("vmware.aspx")]
+    public void PageStartsAfreshWhenTheSessionHasExpired(string file)
+    {
+        var page = WebPage.Open("001_AxNetworkCSharp", file);
+        page.Set("ctlPassword", "Stand-in-2024");
+        page.Click("ctlConnect");
+        Assert.Equal("Disconnect", page["ctlConnect"]);
+        page.ForgetSession();
+        page.Click("ctlConnect");
+        Assert.Equal("Connect", page["ctlConnect"]);
+        Assert.StartsWith("4102:", page["ctlResult"]);
+    }
 }

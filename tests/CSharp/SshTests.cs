@@ -60,6 +60,13 @@ public class SshTests
         page.Click("ctlGET");
         Assert.Equal("0: Success", page["ctlResult"]);
         Assert.Equal("scp from C#\n", File.ReadAllText(local));
+
+        // A local file typed in another folder stays in the temporary folder.
+        File.Delete(local);
+        page.Set("ctlLocalFile", "/srv/axnetwork-elsewhere/" + Path.GetFileName(local));
+        page.Click("ctlGET");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Equal("scp from C#\n", File.ReadAllText(local));
     }
 
     [Fact]
@@ -86,6 +93,13 @@ public class SshTests
         Assert.Equal("sftp from C#\n", File.ReadAllText(Home + "sftp-cs.txt"));
 
         File.Delete(local);
+        page.Click("ctlCopyToLocal");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.Equal("sftp from C#\n", File.ReadAllText(local));
+
+        // A local file typed in another folder stays in the temporary folder.
+        File.Delete(local);
+        page.Set("ctlLocalFile", "/srv/axnetwork-elsewhere/" + Path.GetFileName(local));
         page.Click("ctlCopyToLocal");
         Assert.Equal("0: Success", page["ctlResult"]);
         Assert.Equal("sftp from C#\n", File.ReadAllText(local));

@@ -77,5 +77,12 @@ public class TftpTests
         page.Click("ctlPUT");
         Assert.Equal("0: Success", page["ctlResult"]);
         Assert.Equal(File.ReadAllBytes(local), File.ReadAllBytes(Served + Path.GetFileName(local)));
+
+        // A local file typed in another folder stays in the temporary folder.
+        File.Delete(local);
+        page.Set("ctlLocalFile", "/srv/axnetwork-elsewhere/" + Path.GetFileName(local));
+        page.Click("ctlGET");
+        Assert.Equal("0: Success", page["ctlResult"]);
+        Assert.True(File.Exists(local));
     }
 }

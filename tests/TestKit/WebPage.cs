@@ -12,6 +12,7 @@ namespace TestKit;
 public class WebPage
 {
     readonly HttpClient client;
+    readonly CookieContainer cookies = new();
     readonly List<Field> fields = new();
     Uri url;
 
@@ -21,7 +22,7 @@ public class WebPage
     WebPage(Uri url)
     {
         this.url = url;
-        client = new HttpClient(new HttpClientHandler { CookieContainer = new CookieContainer(), UseProxy = false })
+        client = new HttpClient(new HttpClientHandler { CookieContainer = cookies, UseProxy = false })
         {
             Timeout = TimeSpan.FromMinutes(5),
         };
@@ -95,6 +96,13 @@ public class WebPage
         }
         else
             field.Value = value;
+    }
+
+    /// <summary>Drops the session cookie, as when the site's session has expired.</summary>
+    public void ForgetSession()
+    {
+        foreach (Cookie cookie in cookies.GetCookies(url))
+            cookie.Expired = true;
     }
 
     /// <summary>Presses a button: posts the form as a browser does, and reads the answer.</summary>

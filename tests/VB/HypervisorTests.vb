@@ -64,4 +64,16 @@ Public Class HypervisorTests
         Assert.DoesNotContain("<option", page.Html)
     End Sub
 
+    <Theory>
+    <InlineData("Xen.aspx", "xen02")>
+    <InlineData("vmware.aspx", "esx01")>
+    Public Sub PageStartsAfreshWhenTheSessionHasExpired(file As String, host As String)
+        Dim page = Connect(file, host, Password)
+        Assert.Equal("Disconnect", page("ctlConnect"))
+        page.ForgetSession()
+        page.Click("ctlConnect")
+        Assert.Equal("Connect", page("ctlConnect"))
+        Assert.StartsWith("4102:", page("ctlResult"))
+    End Sub
+
 End Class

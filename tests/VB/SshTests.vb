@@ -39,6 +39,13 @@ Public Class SshTests
         page.Click("ctlGET")
         Assert.Equal("0: Success", page("ctlResult"))
         Assert.Equal("scp from VB" & vbLf, File.ReadAllText(local))
+
+        ' A local file typed in another folder stays in the temporary folder.
+        File.Delete(local)
+        page.Set("ctlLocalFile", "/srv/axnetwork-elsewhere/axnetwork-scp-vb.txt")
+        page.Click("ctlGET")
+        Assert.Equal("0: Success", page("ctlResult"))
+        Assert.Equal("scp from VB" & vbLf, File.ReadAllText(local))
     End Sub
 
     <Fact>
@@ -49,6 +56,13 @@ Public Class SshTests
         Programs.Shell("echo 'sftp to VB' > " & Home & "sftp-vb.txt")
         page.Set("ctlRemoteFile", "sftp-vb.txt")
         page.Set("ctlLocalFile", local)
+        page.Click("ctlCopy")
+        Assert.Equal("0: Success", page("ctlResult"))
+        Assert.Equal("sftp to VB" & vbLf, File.ReadAllText(local))
+
+        ' A local file typed in another folder stays in the temporary folder.
+        File.Delete(local)
+        page.Set("ctlLocalFile", "/srv/axnetwork-elsewhere/axnetwork-sftp-vb.txt")
         page.Click("ctlCopy")
         Assert.Equal("0: Success", page("ctlResult"))
         Assert.Equal("sftp to VB" & vbLf, File.ReadAllText(local))

@@ -34,6 +34,13 @@ Public Class TftpTests
         page.Click("ctlPUT")
         Assert.Equal("0: Success", page("ctlResult"))
         Assert.Equal(File.ReadAllBytes(local), File.ReadAllBytes(served & name))
+
+        ' A local file typed in another folder stays in the temporary folder.
+        File.Delete(local)
+        page.Set("ctlLocalFile", "/srv/axnetwork-elsewhere/" & name)
+        page.Click("ctlGET")
+        Assert.Equal("0: Success", page("ctlResult"))
+        Assert.True(File.Exists(local))
     End Sub
 
 End Class

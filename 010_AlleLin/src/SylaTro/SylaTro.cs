@@ -120,8 +120,9 @@ namespace SylaTro
                 System.Console.Write("  > ");
                 strInput = System.Console.ReadLine();
                 
-                // ReadLine returns null at end of input, so reading Length here throws if the
-                // console input is closed.
+                // ReadLine returns null at end of input: the answer is as a blank line's.
+                if (strInput == null)
+                    break;
                 if (strInput.Length > 0)
                 {
                     strValue = strInput;

@@ -135,8 +135,10 @@ namespace SnmpDemo
             do
             {
                 Console.Write("  > ");
-                // ReadLine returns null at end of input, and the Length check then throws.
+                // ReadLine returns null at end of input: the answer is as a blank line's.
                 strInput = Console.ReadLine();
+                if (strInput == null)
+                    break;
                 // A blank line leaves result unchanged, so with bAllowEmpty true and no default
                 // the method returns the empty string.
                 if (strInput.Length > 0)

@@ -139,6 +139,7 @@ Module SnmpProgram
         Do
             Console.Write("  > ")
             strReadLine = Console.ReadLine()
+            If strReadLine Is Nothing Then Exit Do
             ' An empty line leaves strReturn unchanged.
             If strReadLine.Length > 0 Then
                 strReturn = strReadLine

@@ -115,6 +115,8 @@ namespace AlleLin
 			{
 				Console.Write("  > ");
 				string text = Console.ReadLine();
+				if (text == null)
+					break;
 				if (text.Length > 0)
 				{
 					result = text;
