@@ -1,14 +1,11 @@
-#pragma warning disable
 using System;
 using System.CodeDom.Compiler;
 using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
-using System.Runtime.CompilerServices;
 using System.Threading;
 using AxNetwork;
 using Microsoft.VisualBasic.ApplicationServices;
-using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.VisualBasic.Devices;
 
 namespace AlleLin.My
@@ -37,28 +34,20 @@ namespace AlleLin.My
 
 namespace AlleLin
 {
-	[StandardModule]
 	internal sealed class WelronexVERDE
 	{
 		[STAThread]
 		public static void Main()
 		{
 			VERDE verde = new VERDEClass();
-			Console.WriteLine("ActiveXperts Network Component {0}\nBuild: {1}\nModule: {2}\nLicense Status: {3}\nLicense Key: {4}\n", new object[5]
-			{
-				verde.Version,
-				verde.Build,
-				verde.Module,
-				verde.LicenseStatus,
-				verde.LicenseKey
-			});
+			Console.WriteLine("ActiveXperts Network Component {0}\nBuild: {1}\nModule: {2}\nLicense Status: {3}\nLicense Key: {4}\n", verde.Version, verde.Build, verde.Module, verde.LicenseStatus, verde.LicenseKey);
 			verde.LogFile = Path.GetTempPath() + "VERDE.log";
 			Console.WriteLine("Log file used: {0}\n", verde.LogFile);
 			verde.Server = ReadInput("Enter name or IP address of the VERDE machine", "", bAllowEmpty: false);
 			verde.ServerAccount = ReadInput("Enter user name to logon to VERDE machine", "mcadmin1", bAllowEmpty: false);
 			verde.ServerPassword = ReadInput("Enter password to logon to VERDE machine", "", bAllowEmpty: false);
-			Console.WriteLine(Operators.ConcatenateObject("ServerUseSSL: ", GetBoolDisplay(verde.ServerUseSSL)));
-			Console.WriteLine(Operators.ConcatenateObject("ServerPort: ", GetPortDisplay(verde.ServerPort)));
+			Console.WriteLine("ServerUseSSL: " + GetBoolDisplay(verde.ServerUseSSL));
+			Console.WriteLine("ServerPort: " + GetPortDisplay(verde.ServerPort));
 			verde.Initialize();
 			Console.WriteLine("Initialize, result: {0}: ({1})", verde.LastError.ToString(), verde.GetErrorDescription(verde.LastError));
 			if (verde.LastError != 0)
@@ -87,9 +76,9 @@ namespace AlleLin
 				counterId = verde.GetFirstCounterID();
 				while (verde.LastError == 0)
 				{
-					string counterDescription2 = verde.GetCounterDescription(counterId);
-					string bstrContextSensitive2 = (verde.IsContextAllowed(counterId) ? "0" : "1");
-					Console.WriteLine("   {0}: {1} {2}", counterDescription2, verde.GetPerfData(imageName, counterId, bstrContextSensitive2), verde.GetCounterUnits(counterId));
+					string counterDescription = verde.GetCounterDescription(counterId);
+					string bstrContextSensitive = (verde.IsContextAllowed(counterId) ? "0" : "1");
+					Console.WriteLine("   {0}: {1} {2}", counterDescription, verde.GetPerfData(imageName, counterId, bstrContextSensitive), verde.GetCounterUnits(counterId));
 					counterId = verde.GetNextCounterID();
 				}
 				imageName = verde.GetNextImage();
@@ -103,7 +92,7 @@ namespace AlleLin
 		private static string ReadInput(string strTitle, string strDefaultValue, bool bAllowEmpty)
 		{
 			string result = "";
-			if (Operators.CompareString(strDefaultValue, "", TextCompare: false) == 0)
+			if (strDefaultValue == "")
 			{
 				Console.WriteLine("{0}:", strTitle);
 			}
@@ -122,40 +111,30 @@ namespace AlleLin
 					result = text;
 				}
 			}
-			while (Operators.CompareString(result, "", TextCompare: false) == 0 && (!bAllowEmpty && Operators.CompareString(strDefaultValue, "", TextCompare: false) == 0));
-			if (Operators.CompareString(result, "", TextCompare: false) == 0)
+			while (result == "" && (!bAllowEmpty && strDefaultValue == ""));
+			if (result == "")
 			{
 				return strDefaultValue;
 			}
 			return result;
 		}
 
-		private static object GetBoolDisplay(object bValue)
+		private static string GetBoolDisplay(bool bValue)
 		{
-			object result;
-			if (Conversions.ToBoolean(bValue))
+			if (bValue)
 			{
-				result = "True";
+				return "True";
 			}
-			else
-			{
-				result = "False";
-			}
-			return result;
+			return "False";
 		}
 
-		private static object GetPortDisplay(object nPort)
+		private static string GetPortDisplay(int nPort)
 		{
-			object result;
-			if (Operators.ConditionalCompareObjectEqual(nPort, 0, TextCompare: false))
+			if (nPort == 0)
 			{
-				result = "default";
+				return "default";
 			}
-			else
-			{
-				result = RuntimeHelpers.GetObjectValue(nPort);
-			}
-			return result;
+			return nPort.ToString();
 		}
 	}
 }
