@@ -1,9 +1,5 @@
 using System;
-using System.Runtime.InteropServices;
 using System.IO;               // Path
-
-using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 
 using System.Threading;         // Thread.Sleep
 
@@ -73,7 +69,7 @@ namespace IPtoCountryDemo
 
             // With no default, only the title is shown, since there is nothing to offer as a
             // blank-line fallback.
-            if (Operators.CompareString(strDefaultValue, "", false) == 0)
+            if (strDefaultValue == "")
             {
                 Console.WriteLine("{0}:", strTitle);
             }
@@ -94,11 +90,11 @@ namespace IPtoCountryDemo
                 {
                     strResult = strInput;
                 }
-            } while (Operators.CompareString(strResult, "", false) == 0 && !bAllowEmpty && Operators.CompareString(strDefaultValue, "", false) == 0);
+            } while (strResult == "" && !bAllowEmpty && strDefaultValue == "");
 
             // Blank input falls back to the default. With a default of "" and bAllowEmpty true,
             // the caller gets "".
-            if (Operators.CompareString(strResult, "", false) == 0)
+            if (strResult == "")
             {
                 return strDefaultValue;
             }
