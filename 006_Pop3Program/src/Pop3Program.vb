@@ -1,4 +1,3 @@
-Imports System.Runtime.CompilerServices
 Imports System.IO
 
 Module Pop3Program
@@ -15,7 +14,7 @@ Sub Main()
 
     ' GetTempPath ends with a separator, so joining without one gives a valid path.
     pop3.LogFile = String.Format("{0}{1}", Path.GetTempPath, "Pop3Log.txt")
-    Console.WriteLine(("ActiveXperts ActiveEmail Toolkit: Build: " & pop3.Build & "; Module: " & pop3.Module))
+    Console.WriteLine("ActiveXperts ActiveEmail Toolkit: Build: " & pop3.Build & "; Module: " & pop3.Module)
     Console.WriteLine(String.Empty)
     Console.WriteLine("Log file can be found here:")
     Console.WriteLine(pop3.LogFile)
@@ -30,30 +29,30 @@ Sub Main()
     Do
         ' ToUpper makes the check case-insensitive; any answer starting with Y or N is accepted,
         ' e.g. "yes".
-        strTemp = ReadInput(("Is " & (strHostName & " a secure POP3 server (y/n)?")), False).ToUpper
+        strTemp = ReadInput("Is " & strHostName & " a secure POP3 server (y/n)?", False).ToUpper
     Loop While Not (strTemp.StartsWith("Y") Or strTemp.StartsWith("N"))
 
     If strTemp.StartsWith("Y") Then
         ' Runs before Connect; 995 is the standard POP3-over-TLS port.
         pop3.SetSecure(995)
-        Console.WriteLine(("SetSecure, result: " & (pop3.LastError.ToString & (" (" & (pop3.GetErrorDescription(pop3.LastError) & ")")))))
+        Console.WriteLine("SetSecure, result: " & pop3.LastError.ToString & " (" & pop3.GetErrorDescription(pop3.LastError) & ")")
     End If
 
     pop3.Connect(strHostName, strAccount, strPassword)
-    Console.WriteLine(("Connect, result: " & (pop3.LastError.ToString & (" (" & (pop3.GetErrorDescription(pop3.LastError) & ")")))))
+    Console.WriteLine("Connect, result: " & pop3.LastError.ToString & " (" & pop3.GetErrorDescription(pop3.LastError) & ")")
 
     If (pop3.LastError = 0) Then
 
         iTotal = pop3.CountMessages
-        Console.WriteLine(("CountMessages, result: " & (pop3.LastError.ToString & (" (" & (pop3.GetErrorDescription(pop3.LastError) & ")")))))
-        Console.WriteLine(("#Messages in inbox: " & iTotal.ToString))
+        Console.WriteLine("CountMessages, result: " & pop3.LastError.ToString & " (" & pop3.GetErrorDescription(pop3.LastError) & ")")
+        Console.WriteLine("#Messages in inbox: " & iTotal.ToString)
         Console.WriteLine("Listing messages...")
 
         ' Messages are numbered from 1; when iTotal is 0 the loop body never runs.
         For iMsg = 1 To iTotal
 
             header = pop3.GetEmailHeader(iMsg)
-            Console.WriteLine(("GetEmailHeader, result: " & (pop3.LastError.ToString & (" (" & (pop3.GetErrorDescription(pop3.LastError) & ")")))))
+            Console.WriteLine("GetEmailHeader, result: " & pop3.LastError.ToString & " (" & pop3.GetErrorDescription(pop3.LastError) & ")")
 
             ' A message whose header fails is skipped and the loop continues.
             If (pop3.LastError = 0) Then

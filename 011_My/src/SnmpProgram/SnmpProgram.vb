@@ -19,7 +19,7 @@ Module SnmpProgram
         Dim strMibFile As String = ""
         Dim strAgent As String = ""
         Dim strCommunity As String = ""
-        Dim strPrintLine As String = ""
+        Dim strOID As String = ""
 
         ' Print component info. 
         Dim strActiveXpertsInfo As String = _
@@ -79,9 +79,9 @@ Module SnmpProgram
         If objSnmpManager.LastError = 0 Then
 
             ' Loop through SNMP table.
-            strPrintLine = "system.sysName.0"
+            strOID = "system.sysName.0"
             ' The walk starts at this value; GetNext then moves on from the last object returned.
-            objSnmpObject = objSnmpManager.Get(strPrintLine)
+            objSnmpObject = objSnmpManager.Get(strOID)
 
             ' A failed Get prints its error and skips the walk, but Close still runs.
             If objSnmpManager.LastError <> 0 Then
