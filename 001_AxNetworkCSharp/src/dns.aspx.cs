@@ -62,7 +62,7 @@ namespace AxNetworkCSharp
             }
             else if (objDnsRecord.Type == objConstants.nwDNS_TYPE_AAAA)
             {
-                Info += "Type             : AAAA\r\n"; ;
+                Info += "Type             : AAAA\r\n";
                 Info += "Name             : " + objDnsRecord.Name + "\r\n";
                 Info += "IPv6 Address     : " + objDnsRecord.Address + "\r\n";
             }

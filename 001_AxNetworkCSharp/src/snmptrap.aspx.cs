@@ -86,7 +86,7 @@ namespace AxNetworkCSharp
                 
                 objObject.Clear();
                 objObject.OID = ctlOID.Text;
-                objObject.Type = GetTypeCode(ctlDataType.SelectedItem.Value.ToString());
+                objObject.Type = GetTypeCode(ctlDataType.SelectedItem.Value);
                 objObject.Value = ctlDataValue.Text;
 
                 object objAddObject = objObject;

@@ -33,7 +33,7 @@ namespace AxNetworkCSharp
             int lMaxHops = 0;
             if (!int.TryParse(ctlMaxHops.Text, out lMaxHops))
             {
-                ctlResult.Text = String.Format("{0}: {1}", "-1", "Max Hops must be numeric."); ;
+                ctlResult.Text = String.Format("{0}: {1}", "-1", "Max Hops must be numeric.");
                 return;
             }
             
