@@ -25,12 +25,9 @@ Partial Public Class httppost
 
         objHttp.Clear()
 
-        Dim strMailer As String
-        strMailer = ctlPost.Text
-
         lResult = objHttp.LastError
         If lResult = 0 Then
-            sResponse = objHttp.Post(ctlWebSite.Text, strMailer)
+            sResponse = objHttp.Post(ctlWebSite.Text, ctlPost.Text)
             ctlResponse.Text = sResponse
             lResult = objHttp.LastError
         End If

@@ -62,33 +62,33 @@ Inherits System.Web.UI.Page
         End If
 
         objSnmpManager.Initialize()
-        Dim nLError As Integer = objSnmpManager.LastError
+        Dim nLastError As Integer = objSnmpManager.LastError
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             objSnmpManager.Open(ctlAgent.Text, ctlCommunity.Text, Integer.Parse(ctlPort.Text))
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
         Dim objSnmpObj As AxNetwork.SnmpObject = Nothing
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             objSnmpObj = objSnmpManager.Get(ObjectIdBox.Text)
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             ObjectIdBox.Text = objSnmpObj.OID
             ctlDataType.Text = Me.GetTypeString(objSnmpObj.Type)
             ctlDataValue.Text = objSnmpObj.Value
         End If
 
-        ctlResult.Text = String.Format("{0}: {1}", nLError, objSnmpManager.GetErrorDescription(nLError))
+        ctlResult.Text = String.Format("{0}: {1}", nLastError, objSnmpManager.GetErrorDescription(nLastError))
 
         objSnmpManager.Close()
 
     End Sub
 
     Protected Sub ctlGetNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ctlGetNext.Click
-        Dim nLError As Integer
+        Dim nLastError As Integer
         Dim strOID As String = ObjectIdBox.Text
 
 
@@ -99,31 +99,31 @@ Inherits System.Web.UI.Page
         End If
 
         objSnmpManager.Initialize()
-        nLError = objSnmpManager.LastError
-        If (nLError = 0) Then
+        nLastError = objSnmpManager.LastError
+        If (nLastError = 0) Then
             objSnmpManager.Open(ctlAgent.Text, ctlCommunity.Text, Integer.Parse(ctlPort.Text))
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
         Dim objSnmpObj As AxNetwork.SnmpObject = Nothing
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             objSnmpObj = objSnmpManager.Get(ObjectIdBox.Text)
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             objSnmpObj = objSnmpManager.GetNext()
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             ctlDataType.Text = Me.GetTypeString(objSnmpObj.Type)
             ctlDataValue.Text = objSnmpObj.Value
             strOID = objSnmpObj.OID
         End If
 
         ObjectIdBox.Text = strOID
-        ctlResult.Text = String.Format("{0}: {1}", nLError, objSnmpManager.GetErrorDescription(nLError))
+        ctlResult.Text = String.Format("{0}: {1}", nLastError, objSnmpManager.GetErrorDescription(nLastError))
 
         objSnmpManager.Close()
     End Sub
@@ -161,7 +161,7 @@ Inherits System.Web.UI.Page
         End Select
     End Function
 
-    Private Function GetTypeString(ByVal numType As Object) As String
+    Private Function GetTypeString(ByVal numType As Integer) As String
         Select Case numType
             Case objConstants.nwSNMP_TYPE_INTEGER32
                 Return ("nwSNMP_TYPE_INTEGER32")
@@ -201,11 +201,11 @@ Inherits System.Web.UI.Page
         objSnmpManager.ProtocolVersion = If(ctlProtocol.SelectedItem.Text = "SNMP v1", objConstants.nwSNMP_VERSION_V1, objConstants.nwSNMP_VERSION_V2C)
 
         objSnmpManager.Initialize()
-        Dim nLError As Integer = objSnmpManager.LastError
+        Dim nLastError As Integer = objSnmpManager.LastError
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             objSnmpManager.Open(ctlAgent.Text, ctlCommunity.Text, Integer.Parse(ctlPort.Text))
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
         'object class
@@ -217,18 +217,18 @@ Inherits System.Web.UI.Page
         objSnmpObj.OID = ObjectIdBox.Text
         objSnmpObj.Type = GetTypeNwConstant(ctlDataType.Text)
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             objSnmpManager.Set(objSnmpObj)
 
-            nLError = objSnmpManager.LastError
+            nLastError = objSnmpManager.LastError
         End If
 
-        If (nLError = 0) Then
+        If (nLastError = 0) Then
             ctlDataType.Text = Me.GetTypeString(objSnmpObj.Type)
             ctlDataValue.Text = objSnmpObj.Value
         End If
 
-        ctlResult.Text = String.Format("{0}: {1}", nLError, objSnmpManager.GetErrorDescription(nLError))
+        ctlResult.Text = String.Format("{0}: {1}", nLastError, objSnmpManager.GetErrorDescription(nLastError))
 
         objSnmpManager.Close()
     End Sub

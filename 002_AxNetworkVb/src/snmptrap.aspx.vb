@@ -75,7 +75,7 @@ Public Class snmptrap
 
             objObject.Clear()
             objObject.OID = ctlOID.Text
-            objObject.Type = GetTypeCode(ctlDataType.SelectedItem.Value.ToString())
+            objObject.Type = GetTypeCode(ctlDataType.SelectedItem.Value)
             objObject.Value = ctlDataValue.Text
 
             objTrap.AddObject(objObject) 'Pass-by-reference
@@ -101,7 +101,7 @@ Public Class snmptrap
     ''' <summary>
     ''' Unknown names fall through to nwSNMP_TYPE_UNDEFINED rather than raising an error.
     ''' </summary>
-    Private Function GetTypeCode(ByVal strType As Object) As Integer
+    Private Function GetTypeCode(ByVal strType As String) As Integer
         Select Case strType
             Case "nwSNMP_TYPE_INTEGER32"
                 Return objConstants.nwSNMP_TYPE_INTEGER32

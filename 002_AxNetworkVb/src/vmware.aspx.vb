@@ -22,9 +22,9 @@ Partial Public Class vmware
     Private bMonitorHost As Boolean
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' First visit only: creates the session state. Later postbacks read it back, so every key
-        ' set here must also be restored in the Else branch.
-        ' A first visit, or a postback whose session has expired, starts afresh.
+        ' A first visit, or a postback whose session has expired, starts afresh and creates the
+        ' session state. Later postbacks read it back, so every key set here must also be restored
+        ' in the Else branch.
         If Not (IsPostBack) OrElse Session.Item(SESSION_OBJ_VMWARE) Is Nothing Then
 
             ' Must exist before LoadCounters, which reads its counter identifiers.
